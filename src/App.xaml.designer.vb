@@ -1,0 +1,16 @@
+Partial Public Class App
+
+    Private _contentLoaded As Boolean
+
+    '''<summary>
+    '''InitializeComponent
+    '''</summary>
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = True
+        Global.System.Windows.Application.LoadComponent(Me, New Global.System.Uri("/SendContactQuasavel;component/App.xaml", Global.System.UriKind.Relative))
+    End Sub
+End Class
