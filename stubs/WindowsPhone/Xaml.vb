@@ -34,15 +34,11 @@ Namespace System.Windows
             For Each Child In Element.Elements
                 Dim Name = Child.Name.LocalName
                 If Name.Contains(".") Then
-                    ' A property element: sets that property, or adds to it when it is a list.
+                    ' A property element adds its children to that list property.
                     Dim Prop = Target.GetType.GetProperty(Name.Split("."c)(1))
                     If Prop Is Nothing Then Continue For
                     For Each Item In Child.Elements
-                        If TypeOf Prop.GetValue(Target) Is IList Then
-                            CType(Prop.GetValue(Target), IList).Add(Create(Item))
-                        Else
-                            Prop.SetValue(Target, Create(Item))
-                        End If
+                        CType(Prop.GetValue(Target), IList).Add(Create(Item))
                     Next
                 ElseIf TypeOf Target Is Panel Then
                     CType(Target, Panel).Children.Add(Create(Child))
@@ -72,8 +68,6 @@ Namespace System.Windows
                 ' Not modelled here: passed over.
             ElseIf Value.StartsWith("{Binding ") Then
                 Bindings.Add(Sub() Bind(Target, Prop, Value))
-            ElseIf Prop.PropertyType.IsEnum Then
-                Prop.SetValue(Target, [Enum].Parse(Prop.PropertyType, Value))
             Else
                 Prop.SetValue(Target, Convert.ChangeType(Value, Prop.PropertyType))
             End If
