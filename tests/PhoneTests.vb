@@ -21,7 +21,8 @@ Public Class PhoneTests
     Private Shared Function StartOn(ParamArray Entries As XElement()) As String
         Dim ContactsFile = Path.GetTempFileName
         Call <ArrayOfContact><%= Entries %></ArrayOfContact>.Save(ContactsFile)
-        Return Start(ContactsFile)
+        StartOn = Start(ContactsFile)
+        File.Delete(ContactsFile)
     End Function
 
     Private Shared ReadOnly Property Page As MainPage
