@@ -107,19 +107,17 @@ Public Class MainPage
 
 #Region "Determine App Title & Version"
     Public Shared Function oApplicationVersion() As String
-        Dim AA As Attribute = Attribute.GetCustomAttribute _
+        Dim AV As AssemblyFileVersionAttribute = Attribute.GetCustomAttribute _
             (System.Reflection.Assembly.GetExecutingAssembly, GetType(AssemblyFileVersionAttribute))
-        Dim AV As AssemblyFileVersionAttribute = AA
-        Return String.Format("Ver. {0}", AV.Version.ToString)
+        Return String.Format("Ver. {0}", AV.Version)
     End Function
     ''' <summary>
     ''' Same pattern for AssemblyTitleAttribute. A fixed credit is appended to the title, and the
     ''' page shows the result upper-cased.
     ''' </summary>
     Public Shared Function oApplicationTitle() As String
-        Dim AA As Attribute = Attribute.GetCustomAttribute _
+        Dim AT As AssemblyTitleAttribute = Attribute.GetCustomAttribute _
             (System.Reflection.Assembly.GetExecutingAssembly, GetType(AssemblyTitleAttribute))
-        Dim AT As AssemblyTitleAttribute = AA
         Return AT.Title & " by Jane Q. Sample, P.E."
     End Function
 #End Region
