@@ -292,7 +292,7 @@ Public Class MainPage
                                 Q = True
                         End Select
                         If Q Then
-                            E = String.Format("{0}", .EmailAddress)
+                            E = .EmailAddress
                             E = CleanString(E)
                             If E.Length > 0 Then
                                 Y = Y & vbCr & E
