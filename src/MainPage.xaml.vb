@@ -164,17 +164,17 @@ Public Class MainPage
     ''' </summary>
     Private Function CleanString(Value As String) As String
         Dim X() As String = Value.Split("~")
-        Dim Crap As Boolean
+        Dim HasText As Boolean
         Dim Y As String = Nothing
 
         For Each A As String In X
             A = A.Trim(" ")
             If A.Length > 0 Then
-                If Crap Then
+                If HasText Then
                     Y = Y & vbCr
                 End If
                 Y = Y & A
-                Crap = True
+                HasText = True
             End If
         Next
         Return Y
