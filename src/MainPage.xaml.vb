@@ -334,9 +334,9 @@ Public Class MainPage
         ' Nothing fails this test, so no compose task opens after GetContact has already reported
         ' the missing selection.
         If TypeOf X Is Contact Then
-            Dim X1 As SmsComposeTask = New SmsComposeTask
-            X1.Body = ComposeBody(X)
-            X1.Show()
+            Dim SmsTask As SmsComposeTask = New SmsComposeTask
+            SmsTask.Body = ComposeBody(X)
+            SmsTask.Show()
         End If
     End Sub
     Private Sub ComposeEmail_Click(sender As Object, e As RoutedEventArgs)
